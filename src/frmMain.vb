@@ -14,7 +14,7 @@ Public Class frmMain
     Public Shared Function GetSystemTimes(ByRef idleTime As Long, ByRef kernelTime As Long, ByRef userTime As Long) As Boolean
     End Function
     <DllImport("user32.dll", EntryPoint:="DestroyIcon", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> _
-    Public Shared Function DestroyIcon(ByVal hIcon As Integer) As Integer
+    Public Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Integer
     End Function
 
     '// Declarations \\=======================================================================
@@ -60,7 +60,7 @@ Public Class frmMain
             usageMonTray.Icon = Icon.FromHandle(hIcon)
             ' GetHicon creates a new handle on every refresh, and Icon.FromHandle does not take
             ' ownership of it. The handle is released here so one is not left behind per update.
-            DestroyIcon(hIcon.ToInt32)
+            DestroyIcon(hIcon)
         Catch ex As Exception
             MessageBox.Show(ex.ToString, "Somethings not right?", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -119,9 +119,12 @@ Public Class frmMain
             End If
             If (bgUsage.IsBusy) Then
                 bgUsage.CancelAsync()
-                ' This gives the worker a moment to see stopMonitor before the components are
-                ' disposed.
-                System.Threading.Thread.Sleep(100)
+                ' The worker sees stopMonitor only after its current interval, so it is waited for
+                ' before the components are disposed and the program ends.
+                Do While bgUsage.IsBusy
+                    System.Threading.Thread.Sleep(100)
+                    Application.DoEvents()
+                Loop
             End If
             bgUsage.Dispose()
             sysMonTray.Icon = Nothing

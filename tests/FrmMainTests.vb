@@ -49,7 +49,8 @@ Public Class FrmMainTests
                                  End Sub)
         f.cMnuStart.PerformClick()
         WaitFor(Function() f.usageMonTray.Icon IsNot Nothing)
-        Assert.InRange(CInt(Field(f, "usage")), 1, 100)
+        ' One core of this machine is kept busy, so the load is at least about its share.
+        Assert.InRange(CInt(Field(f, "usage")), 50 \ Environment.ProcessorCount, 100)
         Assert.True(Inked(f, Color.Blue))
         f.cMnuStop.PerformClick()
         WaitFor(Function() Not f.bgUsage.IsBusy AndAlso f.usageMonTray.Icon Is Nothing)

@@ -196,7 +196,8 @@ Public Class FrmMainTests
         Dim ink = Color.Transparent
         For x = 0 To image.Width - 1
             For y = 0 To image.Height - 1
-                If image.GetPixel(x, y).A > ink.A Then ink = image.GetPixel(x, y)
+                Dim pixel = image.GetPixel(x, y)
+                If pixel.A > ink.A Then ink = pixel
             Next
         Next
         Return Math.Abs(CInt(ink.R) - colour.R) + Math.Abs(CInt(ink.G) - colour.G) + Math.Abs(CInt(ink.B) - colour.B) < 16

@@ -43,7 +43,7 @@ Public Class frmMain
     Dim cIdle As Long
     Dim cKernel As Long
     Dim cUser As Long
-    Dim systemTime As Integer
+    Dim systemTime As Long
     Dim totalCpuUsage As Integer
     '// Functions \\=======================================================================
     Public Sub createTextIcon()
@@ -87,10 +87,12 @@ Public Class frmMain
                 cUser = eUser - sUser
 
                 '// Sum \\================================================================================
-                systemTime = Convert.ToInt32(cKernel + cUser)
+                systemTime = Convert.ToInt64(cKernel + cUser)
 
                 '// Calculate Cpu Usage on percentage basis \\===========================================
-                totalCpuUsage = CInt(((systemTime - cIdle) * 100) / systemTime)
+                ' No processor time passed between two samples says nothing new, so the last
+                ' figure stays.
+                If systemTime <> 0 Then totalCpuUsage = CInt(((systemTime - cIdle) * 100) / systemTime)
                 ' Worked example over one interval: kernel 8000, user 2000, idle 6000 gives
                 ' systemTime 10000 and usage (10000 - 6000) * 100 / 10000 = 40 percent.
                 usage = totalCpuUsage
@@ -234,10 +236,13 @@ Public Class frmMain
             fd.ShowColor = True
             fd.ShowEffects = True
             If (fd.ShowDialog = Windows.Forms.DialogResult.OK) Then
+                Dim oldFont As Font = fontToUse
                 fontToUse = fd.Font
                 ' The dialog returns a size in points. The font is rebuilt in pixel units to match
                 ' the default font.
                 fontToUse = New Font(fd.Font.Name, fd.Font.Size, fd.Font.Style, System.Drawing.GraphicsUnit.Pixel)
+                oldFont.Dispose()
+                brushToUse.Dispose()
                 brushToUse = New SolidBrush(fd.Color)
             End If
             fd.Dispose()
@@ -248,6 +253,8 @@ Public Class frmMain
     Private Sub cmMnuFontDefault_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmMnuFontDefault.Click
         Try
             If (MessageBox.Show("This will set the font type, size, color, ect.. to the default values.", "  You Sure?", MessageBoxButtons.YesNo, MessageBoxIcon.None) = Windows.Forms.DialogResult.Yes) Then
+                fontToUse.Dispose()
+                brushToUse.Dispose()
                 fontToUse = New Font("arialnarrow", 9.5!, FontStyle.Regular, GraphicsUnit.Pixel)
                 brushToUse = New SolidBrush(Color.Blue)
             End If
@@ -259,8 +266,9 @@ Public Class frmMain
         Try
             Dim newSpeed As String = InputBox("Put in the value for how often you want your systems cpu usage to appear." & vbCrLf & vbCrLf & "The value is in Milli-Seconds and should probably be 500(ms) or longer. Up to you on how fast though.", "  Interval", usageUpdateSpeed.ToString, -1, -1)
             ' CInt rounds decimal input, so 250.6 becomes 251. The value goes straight to
-            ' Thread.Sleep, where -1 means wait forever and any other negative number throws.
-            If (Not String.IsNullOrEmpty(newSpeed) = True And IsNumeric(newSpeed) = True) Then usageUpdateSpeed = CInt(newSpeed)
+            ' Thread.Sleep, where -1 means wait forever, any other negative number throws and 0 does
+            ' not wait at all, so only a positive number is taken.
+            If (Not String.IsNullOrEmpty(newSpeed) = True And IsNumeric(newSpeed) = True) AndAlso CInt(newSpeed) > 0 Then usageUpdateSpeed = CInt(newSpeed)
         Catch ex As Exception
             MessageBox.Show(ex.ToString, "Somethings not right?", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try

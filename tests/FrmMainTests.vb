@@ -58,6 +58,22 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
+    Public Sub Start_SampleBeyondIntegerRange_ShowsLoadFigure()
+        Dim f = Loaded()
+        f.cMnuStart.PerformClick()
+        WaitFor(Function() CLng(Field(f, "sKernel")) <> 0)
+        ' The first sample is moved back by one idle minute on four cores, in 100-nanosecond
+        ' units, as a long interval on a machine with several cores would give.
+        For Each name In {"sIdle", "sKernel"}
+            Dim info = GetType(frmMain).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            info.SetValue(f, CLng(info.GetValue(f)) - 4 * 600000000L)
+        Next
+        WaitFor(Function() f.usageMonTray.Icon IsNot Nothing)
+        Assert.InRange(CInt(Field(f, "usage")), 0, 5)
+        f.cMnuExit.PerformClick()
+    End Sub
+
+    <Fact>
     Public Sub DoubleClick_StartsWhenIdle_StopsWhenRunning()
         Dim f = Loaded()
         DoubleClick(f.sysMonTray, MouseButtons.Right)

@@ -65,8 +65,7 @@ Public Class FrmMainTests
         ' The first sample is moved back by one idle minute on four cores, in 100-nanosecond
         ' units, as a long interval on a machine with several cores would give.
         For Each name In {"sIdle", "sKernel"}
-            Dim info = GetType(frmMain).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-            info.SetValue(f, CLng(info.GetValue(f)) - 4 * 600000000L)
+            PrivateField(name).SetValue(f, CLng(Field(f, name)) - 4 * 600000000L)
         Next
         WaitFor(Function() f.usageMonTray.Icon IsNot Nothing)
         Assert.InRange(CInt(Field(f, "usage")), 0, 5)
@@ -197,8 +196,12 @@ Public Class FrmMainTests
         Assert.True(done())
     End Sub
 
+    Private Shared Function PrivateField(name As String) As Reflection.FieldInfo
+        Return GetType(frmMain).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+    End Function
+
     Private Shared Function Field(f As frmMain, name As String) As Object
-        Return GetType(frmMain).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+        Return PrivateField(name).GetValue(f)
     End Function
 
     Private Shared Function Chosen(f As frmMain) As String

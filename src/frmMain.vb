@@ -87,7 +87,7 @@ Public Class frmMain
                 cUser = eUser - sUser
 
                 '// Sum \\================================================================================
-                systemTime = Convert.ToInt64(cKernel + cUser)
+                systemTime = cKernel + cUser
 
                 '// Calculate Cpu Usage on percentage basis \\===========================================
                 ' No processor time passed between two samples says nothing new, so the last

@@ -237,7 +237,6 @@ Public Class frmMain
             fd.ShowEffects = True
             If (fd.ShowDialog = Windows.Forms.DialogResult.OK) Then
                 Dim oldFont As Font = fontToUse
-                fontToUse = fd.Font
                 ' The dialog returns a size in points. The font is rebuilt in pixel units to match
                 ' the default font.
                 fontToUse = New Font(fd.Font.Name, fd.Font.Size, fd.Font.Style, System.Drawing.GraphicsUnit.Pixel)

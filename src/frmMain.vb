@@ -234,7 +234,6 @@ Public Class frmMain
             fd.AllowVerticalFonts = True
             fd.ShowEffects = True
             fd.ShowColor = True
-            fd.ShowEffects = True
             If (fd.ShowDialog = Windows.Forms.DialogResult.OK) Then
                 Dim oldFont As Font = fontToUse
                 ' The dialog returns a size in points. The font is rebuilt in pixel units to match
